@@ -228,21 +228,20 @@ Friend Class BorderPropertiesConverter
 
                     ' Now, with all of the components, parse and create the 
                     ' actual instance object of type BorderProperties. 
-                    Dim temp0 As Short = CShort(arrstring(0))
-                    Dim temp1 As Color = ColorTranslator.FromHtml(arrstring(1))
-                    Dim temp2 As Boolean = CBool(arrstring(2))
-                    Dim temp3 As DashStyle = CInt(arrstring(3))
-                    Dim temp4 As Border3DStyle = CInt(arrstring(4))
-                    ' Index 5 is the start colour and index 6 the end colour, so temp7 and
-                    ' temp5 land in the start and end slots of the constructor call below.
-                    Dim temp7 As Color = ColorTranslator.FromHtml(arrstring(5))
-                    Dim temp5 As Color = ColorTranslator.FromHtml(arrstring(6))
-                    Dim temp6 As LinearGradientMode = CInt(arrstring(7))
+                    Dim borderWidth As Short = CShort(arrstring(0))
+                    Dim borderColor As Color = ColorTranslator.FromHtml(arrstring(1))
+                    Dim borderGradiant As Boolean = CBool(arrstring(2))
+                    Dim borderDashStyle As DashStyle = CInt(arrstring(3))
+                    Dim borderStyle As Border3DStyle = CInt(arrstring(4))
+                    ' Index 5 is the start colour and index 6 the end colour.
+                    Dim startColor As Color = ColorTranslator.FromHtml(arrstring(5))
+                    Dim endColor As Color = ColorTranslator.FromHtml(arrstring(6))
+                    Dim gradiantStyle As LinearGradientMode = CInt(arrstring(7))
 
 
                     ' The constructor writes the fields directly, so building from text raises
                     ' no PropertyChanged.
-                    newObject = New BorderProperties(temp0, temp1, temp2, temp3, temp4, temp7, temp5, temp6)
+                    newObject = New BorderProperties(borderWidth, borderColor, borderGradiant, borderDashStyle, borderStyle, startColor, endColor, gradiantStyle)
 
                     Return newObject
                 Else
