@@ -204,7 +204,6 @@ Friend Class BorderPropertiesConverter
    ByVal value As Object) As Object
 
         Dim val As String = Nothing
-        Dim newObject As Object = Nothing
 
         Try
             val = CType(value, String)
@@ -224,7 +223,7 @@ Friend Class BorderPropertiesConverter
                     ' expected string will be: 
                     'BorderThickness,#BorderColor,bordargradiant,Borderdash_Style,BorderStyle,#startColor,#endColor,Gradiant_Style)
 
-                    Dim arrstring() As String = val.Split(CType(",", Char))
+                    Dim arrstring() As String = val.Split(","c)
 
                     ' Now, with all of the components, parse and create the 
                     ' actual instance object of type BorderProperties. 
@@ -241,9 +240,7 @@ Friend Class BorderPropertiesConverter
 
                     ' The constructor writes the fields directly, so building from text raises
                     ' no PropertyChanged.
-                    newObject = New BorderProperties(borderWidth, borderColor, borderGradiant, borderDashStyle, borderStyle, startColor, endColor, gradiantStyle)
-
-                    Return newObject
+                    Return New BorderProperties(borderWidth, borderColor, borderGradiant, borderDashStyle, borderStyle, startColor, endColor, gradiantStyle)
                 Else
 
                     ' Empty or whitespace-only text goes to the base converter. Anything it
@@ -260,7 +257,7 @@ Friend Class BorderPropertiesConverter
         End Try
 
         ' Reached only when the value is Nothing, so Nothing is returned.
-        Return newObject
+        Return Nothing
 
     End Function
 
